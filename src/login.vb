@@ -1,0 +1,59 @@
+' The login page's object: signs the administrator in with forms authentication (the
+' account is in web.config) and remembers the user name or signs in automatically, as the
+' user chose, in the rememberme cookie.
+Public Class login
+    Public sUsername As String = ""
+    Public sLoginType As String = "" ' "a" auto login, "u" save user name, "" always ask
+    Public Message As String = ""
+    Public PageHeader As String = ""
+    Public PageFooter As String = ""
+    Private Page As _login
+
+    Public Sub New(page As _login)
+        Me.Page = page
+    End Sub
+
+    Public Sub Page_Main()
+        Dim Request As HttpRequest = HttpContext.Current.Request
+        Dim cookie As HttpCookie = Request.Cookies("rememberme")
+        If Request.HttpMethod = "POST" Then
+            sUsername = Request.Form("username")
+            sLoginType = Request.Form("rememberme")
+            If FormsAuthentication.Authenticate(sUsername, Request.Form("password")) Then
+                cookie = New HttpCookie("rememberme")
+                If sLoginType <> "" Then
+                    cookie("username") = sUsername
+                    cookie("logintype") = sLoginType
+                    cookie.Expires = Now.AddYears(1)
+                Else
+                    cookie.Expires = Now.AddYears(-1)
+                End If
+                HttpContext.Current.Response.Cookies.Add(cookie)
+                FormsAuthentication.RedirectFromLoginPage(sUsername, sLoginType = "a")
+            Else
+                Message = Page.Language.Phrase("InvalidUidPwd")
+            End If
+        ElseIf cookie IsNot Nothing Then
+            sUsername = cookie("username")
+            sLoginType = cookie("logintype")
+            If sLoginType = "a" AndAlso Page.User.Identity.IsAuthenticated Then
+                FormsAuthentication.RedirectFromLoginPage(Page.User.Identity.Name, True)
+            End If
+        End If
+    End Sub
+
+    Public Sub ShowMessage()
+        If Message <> "" Then
+            HttpContext.Current.Response.Write("<p class=""aspnetmaker ewMessage"">" & Message & "</p>")
+            Message = ""
+        End If
+    End Sub
+
+    Public Sub ShowPageHeader()
+        If PageHeader <> "" Then HttpContext.Current.Response.Write(PageHeader)
+    End Sub
+
+    Public Sub ShowPageFooter()
+        If PageFooter <> "" Then HttpContext.Current.Response.Write(PageFooter)
+    End Sub
+End Class
