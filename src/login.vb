@@ -1,6 +1,5 @@
-' The login page's object: signs the administrator in with forms authentication (the
-' account is in web.config) and remembers the user name or signs in automatically, as the
-' user chose, in the rememberme cookie.
+' The login page's object: signs the administrator in with forms authentication and keeps
+' the remember-me choice in the rememberme cookie.
 Public Class login
     Public sUsername As String = ""
     Public sLoginType As String = "" ' "a" auto login, "u" save user name, "" always ask

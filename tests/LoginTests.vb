@@ -1,7 +1,3 @@
-Imports System.Net
-Imports System.Net.Http
-Imports Xunit
-
 ' Starts the site with start.sh, waits until the page answers, and ends its process tree.
 Public Class Site
     Implements IDisposable
@@ -62,6 +58,12 @@ Public Class LoginTests
         Dim response = Post("admin", "")
         Assert.Equal(HttpStatusCode.Found, response.StatusCode)
         Assert.Contains(response.Headers.GetValues("Set-Cookie"), Function(cookie) cookie.Contains("AUTH="))
+    End Sub
+
+    <Fact>
+    Sub AutoLoginNeedsAValidTicket()
+        Browser.DefaultRequestHeaders.Add("Cookie", "rememberme=username=admin&logintype=a")
+        Assert.Contains("value=""a"" checked", Text(Visit()))
     End Sub
 
     <Fact>
