@@ -13,12 +13,11 @@ Public Class login
     End Sub
 
     Public Sub Page_Main()
-        Dim Request As HttpRequest = HttpContext.Current.Request
-        Dim cookie As HttpCookie = Request.Cookies("rememberme")
-        If Request.HttpMethod = "POST" Then
-            sUsername = Request.Form("username")
-            sLoginType = Request.Form("rememberme")
-            If FormsAuthentication.Authenticate(sUsername, Request.Form("password")) Then
+        Dim cookie As HttpCookie = Page.Request.Cookies("rememberme")
+        If Page.Request.HttpMethod = "POST" Then
+            sUsername = Page.Request.Form("username")
+            sLoginType = Page.Request.Form("rememberme")
+            If FormsAuthentication.Authenticate(sUsername, Page.Request.Form("password")) Then
                 cookie = New HttpCookie("rememberme")
                 If sLoginType <> "" Then
                     cookie("username") = sUsername
@@ -27,7 +26,7 @@ Public Class login
                 Else
                     cookie.Expires = Now.AddYears(-1)
                 End If
-                HttpContext.Current.Response.Cookies.Add(cookie)
+                Page.Response.Cookies.Add(cookie)
                 FormsAuthentication.RedirectFromLoginPage(sUsername, sLoginType = "a")
             Else
                 Message = Page.Language.Phrase("InvalidUidPwd")
@@ -43,16 +42,16 @@ Public Class login
 
     Public Sub ShowMessage()
         If Message <> "" Then
-            HttpContext.Current.Response.Write("<p class=""aspnetmaker ewMessage"">" & Message & "</p>")
+            Page.Response.Write("<p class=""aspnetmaker ewMessage"">" & Message & "</p>")
             Message = ""
         End If
     End Sub
 
     Public Sub ShowPageHeader()
-        If PageHeader <> "" Then HttpContext.Current.Response.Write(PageHeader)
+        If PageHeader <> "" Then Page.Response.Write(PageHeader)
     End Sub
 
     Public Sub ShowPageFooter()
-        If PageFooter <> "" Then HttpContext.Current.Response.Write(PageFooter)
+        If PageFooter <> "" Then Page.Response.Write(PageFooter)
     End Sub
 End Class
